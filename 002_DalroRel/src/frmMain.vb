@@ -62,7 +62,10 @@ Public Class frmMain
         Dim OutputUI As New Process()
         OutputUI.StartInfo.UseShellExecute = False
         OutputUI.StartInfo.RedirectStandardOutput = True
-        OutputUI.StartInfo.FileName = sRunCommand
+        ' The quoted program goes to FileName and the rest of the line to Arguments.
+        Dim nProgramEnd As Integer = sRunCommand.IndexOf("""", 1)
+        OutputUI.StartInfo.FileName = sRunCommand.Substring(1, nProgramEnd - 1)
+        OutputUI.StartInfo.Arguments = sRunCommand.Substring(nProgramEnd + 1)
 
         OutputUI.Start()
 
@@ -75,7 +78,7 @@ Public Class frmMain
         Return StdOut
     End Function
 
-    Private Sub CheckBox_UseWebServer_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox_UseWebServer_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox_UseWebServer.CheckedChanged
         If sender.Checked Then
             Label1.Visible = True
             TextBox_Port.Visible = True
