@@ -94,6 +94,7 @@ Public Class FormTests
         Dim sLog As String = Path.Combine(Application.StartupPath, "TorleRoManager.log")
         Find(Of TextBox)("TextBox_Port").Text = " 6060 "
         Assert.Equal("Service was successfully installed. You can start the service from Windows Management Console.", ClickForMessage("Button_InstallService"))
+        Assert.True(File.Exists(sServiceRecord))
         Assert.EndsWith("installed with -ws 6060 -dlog +" & Application.StartupPath & "\TorleRoManager.log", File.ReadAllLines(sLog).Last())
         Assert.StartsWith("There were errors while installing the service: rlm: ", ClickForMessage("Button_InstallService"))
         Assert.Equal("Service was successfully uninstalled.", ClickForMessage("Button_Uninstall"))

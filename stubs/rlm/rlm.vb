@@ -5,7 +5,9 @@ Imports System.IO
 
 Module Rlm
     Function Main(ByVal args As String()) As Integer
-        Dim sRecord As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "rlm.service")
+        ' DalroRel starts this program by a path with a backslash, which Mono keeps as it is given.
+        Dim sProgram As String = Reflection.Assembly.GetEntryAssembly().Location.Replace("\"c, Path.DirectorySeparatorChar)
+        Dim sRecord As String = Path.Combine(Path.GetDirectoryName(sProgram), "rlm.service")
         Dim sAction As String = "", sOptions As String = "", sLog As String = ""
         Dim i As Integer = 0
         While i < args.Length
