@@ -115,9 +115,9 @@ Public Class FormTests
 
     <Fact>
     Public Sub ServiceButtonsAndClose()
-        ' Mono has no service manager: the handlers swallow its error, as they do a missing service.
-        Find(Of Button)("Button1").PerformClick()
-        Find(Of Button)("Button2").PerformClick()
+        ' Mono has no service manager: the handlers show its error, as they do a missing service's.
+        Assert.StartsWith("There were errors while starting the service: ", ClickForMessage("Button1"))
+        Assert.StartsWith("There were errors while stopping the service: ", ClickForMessage("Button2"))
         Find(Of Button)("Button_Close").PerformClick()
         Assert.True(oForm.IsDisposed)
     End Sub

@@ -193,9 +193,10 @@ Public Class frmMain
             Dim ctrlServiceController As New System.ServiceProcess.ServiceController("RLM")
             ctrlServiceController.ServiceName = "RLM"
             ' Start is only called outside Running and StartPending, because starting a running
-            ' service throws. Any error, such as a missing service, is swallowed with no message.
+            ' service throws. Any error, such as a missing service, is shown in a message.
             If (ctrlServiceController.Status <> System.ServiceProcess.ServiceControllerStatus.Running) And (ctrlServiceController.Status <> System.ServiceProcess.ServiceControllerStatus.StartPending) Then ctrlServiceController.Start()
-        Catch
+        Catch ex As Exception
+            MsgBox("There were errors while starting the service: " & ex.Message)
         End Try
     End Sub
 
@@ -205,8 +206,8 @@ Public Class frmMain
             ctrlServiceController.ServiceName = "RLM"
             ' Stop is likewise skipped when the service is already stopped or stopping.
             If (ctrlServiceController.Status <> System.ServiceProcess.ServiceControllerStatus.Stopped) And (ctrlServiceController.Status <> System.ServiceProcess.ServiceControllerStatus.StopPending) Then ctrlServiceController.Stop()
-        Catch
-
+        Catch ex As Exception
+            MsgBox("There were errors while stopping the service: " & ex.Message)
         End Try
     End Sub
 End Class
