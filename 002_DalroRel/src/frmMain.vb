@@ -176,7 +176,7 @@ Public Class frmMain
 
         sBody = BrimevioFileIO.clsPaths.ParseURLCharacters(sBody, True, True)
 
-        OpenEmailClient("support@vendor.example", TextBox_Customer.Text & "; Brimevio network license activation request", sBody)
+        OpenEmailClient("support@vendor.example", BrimevioFileIO.clsPaths.ParseURLCharacters(TextBox_Customer.Text & "; Brimevio network license activation request", True, True), sBody)
     End Sub
 
     Private Sub Button_Close_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Close.Click
