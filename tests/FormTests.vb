@@ -82,10 +82,10 @@ Public Class FormTests
     Public Sub WebConsoleCheckBox_HidesAndShowsThePort()
         Dim oCheckBox As CheckBox = Find(Of CheckBox)("CheckBox_UseWebServer")
         oCheckBox.Checked = False
-        Assert.False(Find(Of Label)("Label1").Visible)
+        Assert.False(Find(Of Label)("Label_Port").Visible)
         Assert.False(Find(Of TextBox)("TextBox_Port").Visible)
         oCheckBox.Checked = True
-        Assert.True(Find(Of Label)("Label1").Visible)
+        Assert.True(Find(Of Label)("Label_Port").Visible)
         Assert.True(Find(Of TextBox)("TextBox_Port").Visible)
     End Sub
 
@@ -116,8 +116,8 @@ Public Class FormTests
     <Fact>
     Public Sub ServiceButtonsAndClose()
         ' Mono has no service manager: the handlers show its error, as they do a missing service's.
-        Assert.StartsWith("There were errors while starting the service: ", ClickForMessage("Button1"))
-        Assert.StartsWith("There were errors while stopping the service: ", ClickForMessage("Button2"))
+        Assert.StartsWith("There were errors while starting the service: ", ClickForMessage("Button_StartService"))
+        Assert.StartsWith("There were errors while stopping the service: ", ClickForMessage("Button_StopService"))
         Find(Of Button)("Button_Close").PerformClick()
         Assert.True(oForm.IsDisposed)
     End Sub

@@ -27,7 +27,7 @@ Partial Class frmMain
         Me.GroupBox5 = New System.Windows.Forms.GroupBox
         Me.Label11 = New System.Windows.Forms.Label
         Me.TextBox_Port = New System.Windows.Forms.TextBox
-        Me.Label1 = New System.Windows.Forms.Label
+        Me.Label_Port = New System.Windows.Forms.Label
         Me.CheckBox_UseWebServer = New System.Windows.Forms.CheckBox
         Me.Button_Uninstall = New System.Windows.Forms.Button
         Me.Button_InstallService = New System.Windows.Forms.Button
@@ -53,8 +53,8 @@ Partial Class frmMain
         Me.Label8 = New System.Windows.Forms.Label
         Me.GroupBox4 = New System.Windows.Forms.GroupBox
         Me.Label9 = New System.Windows.Forms.Label
-        Me.Button1 = New System.Windows.Forms.Button
-        Me.Button2 = New System.Windows.Forms.Button
+        Me.Button_StartService = New System.Windows.Forms.Button
+        Me.Button_StopService = New System.Windows.Forms.Button
         Me.GroupBox1.SuspendLayout()
         Me.GroupBox5.SuspendLayout()
         Me.GroupBox2.SuspendLayout()
@@ -80,7 +80,7 @@ Partial Class frmMain
         '
         Me.GroupBox5.Controls.Add(Me.Label11)
         Me.GroupBox5.Controls.Add(Me.TextBox_Port)
-        Me.GroupBox5.Controls.Add(Me.Label1)
+        Me.GroupBox5.Controls.Add(Me.Label_Port)
         Me.GroupBox5.Controls.Add(Me.CheckBox_UseWebServer)
         Me.GroupBox5.Location = New System.Drawing.Point(14, 19)
         Me.GroupBox5.Name = "GroupBox5"
@@ -106,14 +106,14 @@ Partial Class frmMain
         Me.TextBox_Port.TabIndex = 7
         Me.TextBox_Port.Text = "5054"
         '
-        'Label1
+        'Label_Port
         '
-        Me.Label1.AutoSize = True
-        Me.Label1.Location = New System.Drawing.Point(229, 22)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(88, 13)
-        Me.Label1.TabIndex = 6
-        Me.Label1.Text = "Web service port"
+        Me.Label_Port.AutoSize = True
+        Me.Label_Port.Location = New System.Drawing.Point(229, 22)
+        Me.Label_Port.Name = "Label_Port"
+        Me.Label_Port.Size = New System.Drawing.Size(88, 13)
+        Me.Label_Port.TabIndex = 6
+        Me.Label_Port.Text = "Web service port"
         '
         'CheckBox_UseWebServer
         '
@@ -343,8 +343,8 @@ Partial Class frmMain
         '
         'GroupBox4
         '
-        Me.GroupBox4.Controls.Add(Me.Button2)
-        Me.GroupBox4.Controls.Add(Me.Button1)
+        Me.GroupBox4.Controls.Add(Me.Button_StopService)
+        Me.GroupBox4.Controls.Add(Me.Button_StartService)
         Me.GroupBox4.Controls.Add(Me.Label9)
         Me.GroupBox4.Location = New System.Drawing.Point(8, 534)
         Me.GroupBox4.Name = "GroupBox4"
@@ -362,23 +362,23 @@ Partial Class frmMain
         Me.Label9.TabIndex = 0
         Me.Label9.Text = "Note: RLM Service can be started at windows service console"
         '
-        'Button1
+        'Button_StartService
         '
-        Me.Button1.Location = New System.Drawing.Point(6, 19)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(162, 23)
-        Me.Button1.TabIndex = 1
-        Me.Button1.Text = "Start RLM-Service"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.Button_StartService.Location = New System.Drawing.Point(6, 19)
+        Me.Button_StartService.Name = "Button_StartService"
+        Me.Button_StartService.Size = New System.Drawing.Size(162, 23)
+        Me.Button_StartService.TabIndex = 1
+        Me.Button_StartService.Text = "Start RLM-Service"
+        Me.Button_StartService.UseVisualStyleBackColor = True
         '
-        'Button2
+        'Button_StopService
         '
-        Me.Button2.Location = New System.Drawing.Point(174, 19)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(162, 23)
-        Me.Button2.TabIndex = 2
-        Me.Button2.Text = "Stop RLM-Service"
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.Button_StopService.Location = New System.Drawing.Point(174, 19)
+        Me.Button_StopService.Name = "Button_StopService"
+        Me.Button_StopService.Size = New System.Drawing.Size(162, 23)
+        Me.Button_StopService.TabIndex = 2
+        Me.Button_StopService.Text = "Stop RLM-Service"
+        Me.Button_StopService.UseVisualStyleBackColor = True
         '
         'frmMain
         '
@@ -433,13 +433,13 @@ Partial Class frmMain
     Friend WithEvents Label9 As System.Windows.Forms.Label
     Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
     Friend WithEvents TextBox_Port As System.Windows.Forms.TextBox
-    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label_Port As System.Windows.Forms.Label
     Friend WithEvents CheckBox_UseWebServer As System.Windows.Forms.CheckBox
     Friend WithEvents TextBox_LicenseServicePort As System.Windows.Forms.TextBox
     Friend WithEvents Label10 As System.Windows.Forms.Label
     Friend WithEvents Label11 As System.Windows.Forms.Label
     Friend WithEvents Label12 As System.Windows.Forms.Label
-    Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Button_StartService As System.Windows.Forms.Button
+    Friend WithEvents Button_StopService As System.Windows.Forms.Button
 
 End Class

@@ -80,10 +80,10 @@ Public Class frmMain
 
     Private Sub CheckBox_UseWebServer_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox_UseWebServer.CheckedChanged
         If sender.Checked Then
-            Label1.Visible = True
+            Label_Port.Visible = True
             TextBox_Port.Visible = True
         Else
-            Label1.Visible = False
+            Label_Port.Visible = False
             TextBox_Port.Visible = False
         End If
     End Sub
@@ -188,7 +188,7 @@ Public Class frmMain
     End Sub
 
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button_StartService_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_StartService.Click
         Try
             Dim ctrlServiceController As New System.ServiceProcess.ServiceController("RLM")
             ctrlServiceController.ServiceName = "RLM"
@@ -200,7 +200,7 @@ Public Class frmMain
         End Try
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+    Private Sub Button_StopService_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_StopService.Click
         Try
             Dim ctrlServiceController As New System.ServiceProcess.ServiceController("RLM")
             ctrlServiceController.ServiceName = "RLM"
