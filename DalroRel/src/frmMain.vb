@@ -8,7 +8,7 @@ Public Class frmMain
         sCurrentDir = System.Windows.Forms.Application.StartupPath
         ' StartupPath normally has no trailing backslash, but a drive root has one, so this leaves
         ' exactly one before the file name.
-        If Not sCurrentDir.EndsWith("\") Then sCurrentDir = sCurrentDir + ("\")
+        If Not sCurrentDir.EndsWith("\") Then sCurrentDir = sCurrentDir & "\"
 
         Dim sCommand As String = ""
         sCommand = """" & sCurrentDir & "rlm.exe"" " & """-delete_service"" "
@@ -29,7 +29,7 @@ Public Class frmMain
 
         Dim sCurrentDir As String
         sCurrentDir = System.Windows.Forms.Application.StartupPath
-        If Not sCurrentDir.EndsWith("\") Then sCurrentDir = sCurrentDir & ("\")
+        If Not sCurrentDir.EndsWith("\") Then sCurrentDir = sCurrentDir & "\"
 
         Dim sCommand As String = ""
         If CheckBox_UseWebServer.Checked Then
@@ -59,21 +59,21 @@ Public Class frmMain
     ''' exited.
     ''' </summary>
     Private Function RunProcess(ByVal sRunCommand As String) As String
-        Dim OutputUI As New Process()
-        OutputUI.StartInfo.UseShellExecute = False
-        OutputUI.StartInfo.RedirectStandardOutput = True
+        Dim oProcess As New Process()
+        oProcess.StartInfo.UseShellExecute = False
+        oProcess.StartInfo.RedirectStandardOutput = True
         ' The quoted program goes to FileName and the rest of the line to Arguments.
         Dim nProgramEnd As Integer = sRunCommand.IndexOf("""", 1)
-        OutputUI.StartInfo.FileName = sRunCommand.Substring(1, nProgramEnd - 1)
-        OutputUI.StartInfo.Arguments = sRunCommand.Substring(nProgramEnd + 1)
+        oProcess.StartInfo.FileName = sRunCommand.Substring(1, nProgramEnd - 1)
+        oProcess.StartInfo.Arguments = sRunCommand.Substring(nProgramEnd + 1)
 
-        OutputUI.Start()
+        oProcess.Start()
 
         'read the output
-        Dim StdOut As String = OutputUI.StandardOutput.ReadToEnd()
+        Dim StdOut As String = oProcess.StandardOutput.ReadToEnd()
         ' Output is read to the end before waiting, because waiting first could block forever once
         ' the child process fills the output pipe.
-        OutputUI.WaitForExit()
+        oProcess.WaitForExit()
 
         Return StdOut
     End Function
@@ -105,7 +105,7 @@ Public Class frmMain
         Else
             ' The serial must have exactly ten digits, so 1234567890 passes and 999999999 fails.
             ' Long is needed because the upper bound is beyond Integer range.
-            If lSerial < 1000000000 Or lSerial > 9999999999 Then
+            If lSerial < Manager.SerialNumberMinValue Or lSerial > Manager.SerialNumberMaxValue Then
                 sMessage = sMessage & "Serial number is not valid" & vbCrLf
             End If
         End If
