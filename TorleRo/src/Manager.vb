@@ -39,9 +39,9 @@ Public Class Manager
         Try
             Dim MyEnvPermObj As New EnvironmentPermission(EnvironmentPermissionAccess.Write, environmentVariable)
             MyEnvPermObj.Demand()
-            Return (SetEnvironmentVariable(environmentVariable, variableValue))
+            Return SetEnvironmentVariable(environmentVariable, variableValue)
         Catch e As SecurityException
-            Return (False)
+            Return False
         End Try
     End Function
 
@@ -96,14 +96,13 @@ Public Class Manager
     ''' the ByRef outputs are left untouched in that case.
     ''' </summary>
     Public Shared Function CheckOutFloatingLicense(ByVal nHandle As IntPtr, ByVal sProduct As String, ByVal sVersion As String, ByRef nDaysLeft As Integer, ByRef sExpires As String, ByRef sActivationKey As String, ByRef sErrorText As String) As IntPtr
-        If GetRlmStat(nHandle) <> 0 Then Return 0
+        If GetRlmStat(nHandle) <> 0 Then Return IntPtr.Zero
 
         Dim nLicense As IntPtr = CheckOut(nHandle, sProduct, sVersion, 1, sErrorText)
         If nLicense <> IntPtr.Zero Then
             nDaysLeft = rlm_license_exp_days(nLicense)
             sExpires = marshalToString(rlm_license_exp(nLicense))
             sActivationKey = marshalToString(rlm_license_contract(nLicense))
-            Return nLicense
         End If
         Return nLicense
     End Function
@@ -119,22 +118,22 @@ Public Class Manager
     Public Shared Function CheckOutRoamingLicense(ByVal sServer As String, ByVal sProduct As String, ByVal sVersion As String, ByVal nDaysToRoam As Integer, ByRef sErrorText As String) As String
 
 
-        Dim bh As New Process
-        bh.StartInfo.UseShellExecute = False
-        bh.StartInfo.RedirectStandardOutput = True
+        Dim oProcess As New Process
+        oProcess.StartInfo.UseShellExecute = False
+        oProcess.StartInfo.RedirectStandardOutput = True
         Dim sAppFolder As String = BrimevioFileIO.clsPaths.GetExecutingAssemblyFolder()
         Dim sDays As String = Convert.ToString(nDaysToRoam)
         ' Plain concatenation, so the folder string must already end in a separator.
-        bh.StartInfo.FileName = sAppFolder & "BorrowLicense.exe"
-        bh.StartInfo.Arguments = QuoteArgument(sServer) & " " & QuoteArgument(sDays) & " " & QuoteArgument(sVersion)
-        bh.Start()
+        oProcess.StartInfo.FileName = sAppFolder & "BorrowLicense.exe"
+        oProcess.StartInfo.Arguments = QuoteArgument(sServer) & " " & QuoteArgument(sDays) & " " & QuoteArgument(sVersion)
+        oProcess.Start()
 
         Dim strOutput As String
         ' Output is read to the end before WaitForExit. Waiting first could hang once the child
         ' fills the pipe buffer.
-        strOutput = bh.StandardOutput.ReadToEnd()
+        strOutput = oProcess.StandardOutput.ReadToEnd()
 
-        bh.WaitForExit()
+        oProcess.WaitForExit()
 
         Return strOutput
     End Function
@@ -203,9 +202,7 @@ Public Class Manager
         rlm_close(nHandle)
     End Sub
     Private Shared Function GetRlmStat(ByVal nHandle As IntPtr) As Integer
-        Dim statRlm As Integer
-        statRlm = rlm_stat(nHandle)
-        Return statRlm
+        Return rlm_stat(nHandle)
     End Function
 
     Public Shared Function GetHostID() As String
@@ -240,15 +237,12 @@ Public Class Manager
         Dim lic As IntPtr = rlm_checkout(handle, prod, ver, count)
         ' If checkout failed set the error text and quit
         Dim rlmstat As Integer = rlm_license_stat(lic)
-        ' A nonzero license status means refusal. The Integer converts to True through implicit
-        ' conversion.
-        If (rlmstat) Then
+        If rlmstat <> 0 Then
             Dim buf As Byte()
             buf = New Byte(RLM.RLM_ERRSTRING_MAX) {}
             sErrorText = "Checkout failed; " & _
-                rlm.marshalToString(rlm_errstring(lic, handle, buf))
-            ' 0 converts to IntPtr.Zero, the failure value callers test.
-            Return 0
+                marshalToString(rlm_errstring(lic, handle, buf))
+            Return IntPtr.Zero
         End If
         Return lic
     End Function
@@ -256,11 +250,11 @@ Public Class Manager
     Public Shared Function GetLicenseAttributes(ByVal license As IntPtr, ByVal prod As String, ByVal nLicenseType As LicenseTypes) As clsLicenseInformation
         Dim nDaysLeft As Integer
         Dim lic As New clsLicenseInformation
-        Dim sExp As String = rlm.marshalToString(rlm_license_exp(license))
+        Dim sExp As String = marshalToString(rlm_license_exp(license))
         nDaysLeft = rlm_license_exp_days(license)
-        Dim sVersion As String = rlm.marshalToString(rlm_license_ver(license))
-        Dim sActivationKey As String = rlm.marshalToString(rlm_license_contract(license))
-        Dim sHostID As String = rlm.marshalToString(rlm_license_hostid(license))
+        Dim sVersion As String = marshalToString(rlm_license_ver(license))
+        Dim sActivationKey As String = marshalToString(rlm_license_contract(license))
+        Dim sHostID As String = marshalToString(rlm_license_hostid(license))
         Dim strResults As String
         strResults = "Attributes of " & prod & _
             vbCrLf & " License type: " & nLicenseType.ToString & _
