@@ -37,13 +37,13 @@ Public Class clsNetworkAdapter
     ''' </summary>
     Public Shared Function GetNetworkAdapters() As List(Of clsNetworkAdapter)
         Dim oList As New List(Of clsNetworkAdapter)
-        Dim aiaNetwork As NetworkInterface
-        For Each aiaNetwork In NetworkInterface.GetAllNetworkInterfaces
-            If aiaNetwork.GetPhysicalAddress.ToString <> "" Then
-                If aiaNetwork.NetworkInterfaceType = NetworkInterfaceType.Ethernet OrElse _
-                    aiaNetwork.NetworkInterfaceType = NetworkInterfaceType.Wireless80211 Then
-                    If aiaNetwork.Name.ToLower.Contains("bluetooth") = False Then
-                        oList.Add(New clsNetworkAdapter(aiaNetwork.Name, aiaNetwork.GetPhysicalAddress.ToString))
+        Dim oInterface As NetworkInterface
+        For Each oInterface In NetworkInterface.GetAllNetworkInterfaces
+            If oInterface.GetPhysicalAddress.ToString <> "" Then
+                If oInterface.NetworkInterfaceType = NetworkInterfaceType.Ethernet OrElse _
+                    oInterface.NetworkInterfaceType = NetworkInterfaceType.Wireless80211 Then
+                    If oInterface.Name.ToLower.Contains("bluetooth") = False Then
+                        oList.Add(New clsNetworkAdapter(oInterface.Name, oInterface.GetPhysicalAddress.ToString))
                     End If
                 End If
             End If
@@ -56,11 +56,11 @@ Public Class clsNetworkAdapter
     ''' "001122AABBCC". A value with dashes, colons or lowercase letters never matches.
     ''' </summary>
     Public Shared Function IsHostIDValid(ByVal sHostId As String) As Boolean
-        For Each aiaNetwork As NetworkInterface In NetworkInterface.GetAllNetworkInterfaces
-            If aiaNetwork.Name.ToLower.Contains("bluetooth") = False Then
-                If aiaNetwork.NetworkInterfaceType = NetworkInterfaceType.Ethernet OrElse _
-                    aiaNetwork.NetworkInterfaceType = NetworkInterfaceType.Wireless80211 Then
-                    If aiaNetwork.GetPhysicalAddress.ToString = sHostId Then Return True
+        For Each oInterface As NetworkInterface In NetworkInterface.GetAllNetworkInterfaces
+            If oInterface.Name.ToLower.Contains("bluetooth") = False Then
+                If oInterface.NetworkInterfaceType = NetworkInterfaceType.Ethernet OrElse _
+                    oInterface.NetworkInterfaceType = NetworkInterfaceType.Wireless80211 Then
+                    If oInterface.GetPhysicalAddress.ToString = sHostId Then Return True
                 End If
             End If
         Next
@@ -103,7 +103,7 @@ Public Class clsNetworkAdapter
 
         ' With no Ethernet or Wi-Fi interface the list is empty, and index -1 throws.
         Dim winner As NetworkInterface = nicList.Item(nicList.Count - 1).Nic
-        Return (winner.GetPhysicalAddress().ToString())
+        Return winner.GetPhysicalAddress().ToString()
     End Function
 
     Private Class NicComparer
